@@ -53,7 +53,7 @@ Public Class FusesAtmega16_32
             Exit Sub
         End If
 
-        Fuses = ComandoReadExtendedFuseBits(Comando)
+        Fuses = ComandoReadFuseHighBits(Comando)
         CheckBox1.Checked = ObtenEstadoDelFuse(Fuses, 7)
         CheckBox2.Checked = ObtenEstadoDelFuse(Fuses, 6)
         CheckBox3.Checked = ObtenEstadoDelFuse(Fuses, 5)
