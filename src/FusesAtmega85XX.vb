@@ -9,6 +9,7 @@ Public Class FusesAtmega85XX
         MyBase.New()
 
         Me.CheckBox1.Text = "S8515C/S8535C"
+        Me.CheckBox1.Width = 96
         Me.CheckBox2.Text = "WDTON"
         Me.Text = "Fuses Atmega8515 8535"
     End Sub

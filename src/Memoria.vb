@@ -364,7 +364,7 @@ InterrupcionError:
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         ' ProgresoAux holds the last programmed address. For example, with
                         ' PrimeraPosicionLibre 200, word 99 gives 49.
-                        Progreso = CInt(Int(ProgresoAux / FilaFinalLibre * 100))
+                        Progreso = CInt(Int(ProgresoAux / (FilaFinalLibre + 0.1) * 100))
                         ' UI events run here during the pass, so the caller must keep controls
                         ' from starting another operation.
                         Application.DoEvents()
@@ -422,7 +422,7 @@ InterrupcionError:
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
-                        Progreso = CInt(Int((ProgresoActual / FilaFinalLibre) * 100))
+                        Progreso = CInt(Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100))
                         Application.DoEvents()
                     Next
                 Next
@@ -468,7 +468,7 @@ InterrupcionError:
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
-                        Progreso = CInt(Int((ProgresoActual / FilaFinalLibre) * 100))
+                        Progreso = CInt(Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100))
                         Application.DoEvents()
                     Next
                 Next
@@ -514,7 +514,7 @@ InterrupcionError:
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
-                        Progreso = CInt(Int((ProgresoActual / FilaFinalLibre) * 100))
+                        Progreso = CInt(Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100))
                         Application.DoEvents()
                     Next
                 Next
@@ -560,7 +560,7 @@ InterrupcionError:
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
-                        Progreso = CInt(Int((ProgresoActual / FilaFinalLibre) * 100))
+                        Progreso = CInt(Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100))
                         Application.DoEvents()
                     Next
                 Next

@@ -56,6 +56,14 @@ Public Class DeviceTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub QuickFlashProgrammingOfABlankImageFinishes()
+        Using dialogs As New Dialogs
+            Chip(dialogs, "AVR 8k").Button2.PerformClick()
+            Assert.Equal({"Ya se puede activar Vcc", "AVR 8K programado."}, dialogs.Messages)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("AT-Mega 8k", "ATMega 8K programado.", &H1FC0)>
     <InlineData("AT-Mega 16k", "ATMega 16K programado.", &H3F80)>
