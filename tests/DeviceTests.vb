@@ -1,5 +1,3 @@
-Imports Xunit
-
 ''' <summary>
 ''' The flash and EEPROM jobs of the main window, on the stand-in chip of stubs/inpout32.c, with the
 ''' images, page values and timings that the main window's chip choice sets, and the track bars'

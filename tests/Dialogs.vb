@@ -1,12 +1,8 @@
-Imports System.IO
-Imports System.Reflection
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' Test helper: answers the message boxes and the file dialog that the program shows while a test
-''' runs, on the test's own thread, and keeps each message's text. Replies are the captions of the
-''' buttons to press, in order; "OK" once they run out. The file dialog opens FileToOpen, or is
-''' cancelled when FileToOpen is Nothing.
+''' runs, on the test's own thread, and keeps each message's text (read from Mono's Windows Forms
+''' dialogs by reflection). Replies are the captions of the buttons to press, in order; "OK" once
+''' they run out. The file dialog opens FileToOpen, or is cancelled when FileToOpen is Nothing.
 ''' </summary>
 Friend Class Dialogs
     Implements IDisposable

@@ -1,6 +1,3 @@
-Imports System.Windows.Forms
-Imports Xunit
-
 ''' <summary>The fuse and lock bit windows, on the stand-in chip of stubs/inpout32.c.</summary>
 Public Class FuseWindowTests
 

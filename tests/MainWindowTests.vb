@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Windows.Forms
-Imports Xunit
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>The jobs of the main window that need no chip.</summary>
