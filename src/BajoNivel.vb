@@ -12,7 +12,7 @@ Module BajoNivel
 
     Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
 
-    Public Declare Function GetTickCount Lib "kernel32" () As Long
+    Public Declare Function GetTickCount Lib "kernel32" () As UInteger
 
 
     Public Const DELAY_AVR8K = 1000

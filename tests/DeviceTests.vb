@@ -54,11 +54,16 @@ Public Class DeviceTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub QuickFlashProgrammingOfABlankImageFinishes()
+    <Theory>
+    <InlineData("AVR 8k", "AVR 8K programado.")>
+    <InlineData("AT-Mega 8k", "ATMega 8K programado.")>
+    <InlineData("AT-Mega 16k", "ATMega 16K programado.")>
+    <InlineData("AT-Mega 32k", "ATMega 32K programado.")>
+    <InlineData("AT-Mega 64k", "ATMega 64K programado.")>
+    Public Sub QuickFlashProgrammingOfABlankImageFinishes(ByVal name As String, ByVal message As String)
         Using dialogs As New Dialogs
-            Chip(dialogs, "AVR 8k").Button2.PerformClick()
-            Assert.Equal({"Ya se puede activar Vcc", "AVR 8K programado."}, dialogs.Messages)
+            Chip(dialogs, name).Button2.PerformClick()
+            Assert.Equal({"Ya se puede activar Vcc", message}, dialogs.Messages)
         End Using
     End Sub
 

@@ -23,6 +23,7 @@ Public Class MainWindowTests
             Assert.Equal({"El archivo se ha abierto correctamente."}, dialogs.Messages)
             Assert.StartsWith(":0000  FFFF FFFF FFFF FFFF FFFF FFFF FFFF FFFF" & vbCrLf &
                               ":0008  940C 002A 0201 FFFF FFFF FFFF FFFF FFFF" & vbCrLf, window.TextBox1.Text)
+            Assert.Equal(13, window.TextBox1.Lines.Count(Function(l) l.StartsWith(":")))
         End Using
     End Sub
 
