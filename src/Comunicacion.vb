@@ -15,12 +15,12 @@ Module Comunicacion
     ''' </summary>
     Sub SetXtalInitialize()
         EstadoControl = EstadoControl Or BinANat("00000100")
-        Out(&H37A, EstadoControl)
+        Out(DireccionControl, EstadoControl)
     End Sub
 
     Sub ClearXtalInitialize()
         EstadoControl = EstadoControl And BinANat("11111011")
-        Out(&H37A, EstadoControl)
+        Out(DireccionControl, EstadoControl)
     End Sub
 
     ''' <summary>
@@ -28,39 +28,39 @@ Module Comunicacion
     ''' </summary>
     Sub SetResetNotSelect()
         EstadoControl = EstadoControl And BinANat("11110111")
-        Out(&H37A, EstadoControl)
+        Out(DireccionControl, EstadoControl)
     End Sub
 
     Sub ClearResetNotSelect()
         EstadoControl = EstadoControl Or BinANat("00001000")
-        Out(&H37A, EstadoControl)
+        Out(DireccionControl, EstadoControl)
     End Sub
 
     Sub SetMosiData5()
         EstadoData = EstadoData Or BinANat("00100000")
-        Out(&H378, EstadoData)
+        Out(DireccionData, EstadoData)
     End Sub
 
     Sub ClearMosiData5()
         EstadoData = EstadoData And BinANat("11011111")
-        Out(&H378, EstadoData)
+        Out(DireccionData, EstadoData)
     End Sub
 
     Sub SetSckData7()
         EstadoData = EstadoData Or BinANat("10000000")
-        Out(&H378, EstadoData)
+        Out(DireccionData, EstadoData)
     End Sub
 
     Sub ClearSckData7()
         EstadoData = EstadoData And BinANat("01111111")
-        Out(&H378, EstadoData)
+        Out(DireccionData, EstadoData)
     End Sub
 
     ''' <summary>
-    ''' Reads bit 6 of the status register at &amp;H379 and returns True when that bit is 1.
+    ''' Reads bit 6 of the status register and returns True when that bit is 1.
     ''' </summary>
     Function GetMisoAck() As Boolean
-        If (BinANat("01000000") And Inp(&H379)) = 0 Then
+        If (BinANat("01000000") And Inp(DireccionStatus)) = 0 Then
             Return False
         Else
             Return True
