@@ -4,8 +4,8 @@ Module Comunicacion
     ''' With delay 1000 and clocks_pulso_sck 8, one wait is 9 pulses of 2 * 1001 passes, or 18018
     ''' passes. A bit takes three waits (54054 passes) and a byte takes 432432.
     ''' </summary>
-    Public delay As Integer = 1000
-    Public clocks_pulso_sck As Integer = 8
+    Public delay As Integer = DELAY_AVR8K
+    Public clocks_pulso_sck As Integer = CLOCKS_PULSO_SCK_AVR8K
 
     ''' <summary>
     ''' EstadoControl and EstadoData hold the last byte written to each port. Each routine changes

@@ -79,22 +79,22 @@ Public Class Form1
 
         ' These timings and the trackbar values below repeat the "AVR 8k" branch of
         ' ComboBox1_SelectionChangeCommitted. Keep both places in step.
-        BajoNivel.Twd_Flash = 5
-        BajoNivel.Twd_Eprom = 10
-        BajoNivel.Trd_Eprom = 10
-        BajoNivel.Twd_Erase = 20
-        BajoNivel.Tw_Init = 20
+        BajoNivel.Twd_Flash = TWD_FLASH_AVR8K
+        BajoNivel.Twd_Eprom = TWD_EPROM_AVR8K
+        BajoNivel.Trd_Eprom = TRD_EPROM_AVR8K
+        BajoNivel.Twd_Erase = TWD_ERASE_AVR8K
+        BajoNivel.Tw_Init = TW_INIT_AVR8K
 
         ' Setting SelectedItem in code does not raise SelectionChangeCommitted, so startup skips
         ' the reinitialise prompt and keeps the image built above.
         Me.ComboBox1.SelectedItem = "AVR 8k"
         Me.Label2.Text = "Delay:" & Str(Comunicacion.delay)
-        Me.TrackBar1.Value = 1000
-        Comunicacion.delay = 1000
+        Me.TrackBar1.Value = DELAY_AVR8K
+        Comunicacion.delay = DELAY_AVR8K
         Me.Label6.Text = "Clocks/Sck:" & Str(Comunicacion.clocks_pulso_sck)
         ' TrackBar2 runs from 0 to 16. 8 is the value every chip branch uses.
-        Me.TrackBar2.Value = 8
-        Comunicacion.clocks_pulso_sck = 8
+        Me.TrackBar2.Value = CLOCKS_PULSO_SCK_AVR8K
+        Comunicacion.clocks_pulso_sck = CLOCKS_PULSO_SCK_AVR8K
 
         Me.TextBox1.SelectionStart = 0
 
@@ -520,15 +520,15 @@ Public Class Form1
             Case "AVR 8k"
                 Ok = MsgBox("Se va a reinicializar el contenido de las memorias.", MsgBoxStyle.OkCancel)
                 If Ok = MsgBoxResult.Ok Then
-                    BajoNivel.Twd_Flash = 5
-                    BajoNivel.Twd_Eprom = 10
-                    BajoNivel.Trd_Eprom = 10
-                    BajoNivel.Twd_Erase = 20
-                    BajoNivel.Tw_Init = 20
-                    Me.TrackBar1.Value = 1000
-                    Comunicacion.delay = 1000
-                    Me.TrackBar2.Value = 8
-                    Comunicacion.clocks_pulso_sck = 8
+                    BajoNivel.Twd_Flash = TWD_FLASH_AVR8K
+                    BajoNivel.Twd_Eprom = TWD_EPROM_AVR8K
+                    BajoNivel.Trd_Eprom = TRD_EPROM_AVR8K
+                    BajoNivel.Twd_Erase = TWD_ERASE_AVR8K
+                    BajoNivel.Tw_Init = TW_INIT_AVR8K
+                    Me.TrackBar1.Value = DELAY_AVR8K
+                    Comunicacion.delay = DELAY_AVR8K
+                    Me.TrackBar2.Value = CLOCKS_PULSO_SCK_AVR8K
+                    Comunicacion.clocks_pulso_sck = CLOCKS_PULSO_SCK_AVR8K
                     Me.Label2.Text = "Delay:" & Str(Comunicacion.delay)
                     Me.Label6.Text = "Clocks/Sck:" & Str(Comunicacion.clocks_pulso_sck)
                     Archivo = New Memoria.ClasseMemoriaAtmel8(512, 8, 16, 64, 8, 8)
@@ -543,15 +543,15 @@ Public Class Form1
                 If Ok = MsgBoxResult.Ok Then
                     ' The ATmega models use much shorter timings and a delay of 1, against 1000
                     ' for AVR 8k.
-                    BajoNivel.Twd_Flash = 1
-                    BajoNivel.Twd_Eprom = 2
-                    BajoNivel.Trd_Eprom = 1
-                    BajoNivel.Twd_Erase = 4
-                    BajoNivel.Tw_Init = 8
-                    Me.TrackBar1.Value = 1
-                    Comunicacion.delay = 1
-                    Me.TrackBar2.Value = 8
-                    Comunicacion.clocks_pulso_sck = 8
+                    BajoNivel.Twd_Flash = TWD_FLASH_ATMEGA8K
+                    BajoNivel.Twd_Eprom = TWD_EPROM_ATMEGA8K
+                    BajoNivel.Trd_Eprom = TRD_EPROM_ATMEGA8K
+                    BajoNivel.Twd_Erase = TWD_ERASE_ATMEGA8K
+                    BajoNivel.Tw_Init = TW_INIT_ATMEGA8K
+                    Me.TrackBar1.Value = DELAY_ATMEGA8K
+                    Comunicacion.delay = DELAY_ATMEGA8K
+                    Me.TrackBar2.Value = CLOCKS_PULSO_SCK_ATMEGA8K
+                    Comunicacion.clocks_pulso_sck = CLOCKS_PULSO_SCK_ATMEGA8K
                     Me.Label2.Text = "Delay:" & Str(Comunicacion.delay)
                     Me.Label6.Text = "Clocks/Sck:" & Str(Comunicacion.clocks_pulso_sck)
                     Archivo = New Memoria.ClasseMemoriaAtmel8(512, 8, 16, 64, 8, 8)
@@ -565,15 +565,15 @@ Public Class Form1
             Case "AT-Mega 16k"
                 Ok = MsgBox("Se va a reinicializar el contenido de las memorias.", MsgBoxStyle.OkCancel)
                 If Ok = MsgBoxResult.Ok Then
-                    BajoNivel.Twd_Flash = 1
-                    BajoNivel.Twd_Eprom = 2
-                    BajoNivel.Trd_Eprom = 1
-                    BajoNivel.Twd_Erase = 4
-                    BajoNivel.Tw_Init = 8
-                    Me.TrackBar1.Value = 1
-                    Comunicacion.delay = 1
-                    Me.TrackBar2.Value = 8
-                    Comunicacion.clocks_pulso_sck = 8
+                    BajoNivel.Twd_Flash = TWD_FLASH_ATMEGA16K
+                    BajoNivel.Twd_Eprom = TWD_EPROM_ATMEGA16K
+                    BajoNivel.Trd_Eprom = TRD_EPROM_ATMEGA16K
+                    BajoNivel.Twd_Erase = TWD_ERASE_ATMEGA16K
+                    BajoNivel.Tw_Init = TW_INIT_ATMEGA16K
+                    Me.TrackBar1.Value = DELAY_ATMEGA16K
+                    Comunicacion.delay = DELAY_ATMEGA16K
+                    Me.TrackBar2.Value = CLOCKS_PULSO_SCK_ATMEGA16K
+                    Comunicacion.clocks_pulso_sck = CLOCKS_PULSO_SCK_ATMEGA16K
                     Me.Label2.Text = "Delay:" & Str(Comunicacion.delay)
                     Me.Label6.Text = "Clocks/Sck:" & Str(Comunicacion.clocks_pulso_sck)
                     Archivo = New Memoria.ClasseMemoriaAtmel8(1024, 8, 16, 64, 8, 8)
@@ -584,15 +584,15 @@ Public Class Form1
             Case "AT-Mega 32k"
                 Ok = MsgBox("Se va a reinicializar el contenido de las memorias.", MsgBoxStyle.OkCancel)
                 If Ok = MsgBoxResult.Ok Then
-                    BajoNivel.Twd_Flash = 1
-                    BajoNivel.Twd_Eprom = 2
-                    BajoNivel.Trd_Eprom = 1
-                    BajoNivel.Twd_Erase = 4
-                    BajoNivel.Tw_Init = 8
-                    Me.TrackBar1.Value = 1
-                    Comunicacion.delay = 1
-                    Me.TrackBar2.Value = 8
-                    Comunicacion.clocks_pulso_sck = 8
+                    BajoNivel.Twd_Flash = TWD_FLASH_ATMEGA32K
+                    BajoNivel.Twd_Eprom = TWD_EPROM_ATMEGA32K
+                    BajoNivel.Trd_Eprom = TRD_EPROM_ATMEGA32K
+                    BajoNivel.Twd_Erase = TWD_ERASE_ATMEGA32K
+                    BajoNivel.Tw_Init = TW_INIT_ATMEGA32K
+                    Me.TrackBar1.Value = DELAY_ATMEGA32K
+                    Comunicacion.delay = DELAY_ATMEGA32K
+                    Me.TrackBar2.Value = CLOCKS_PULSO_SCK_ATMEGA32K
+                    Comunicacion.clocks_pulso_sck = CLOCKS_PULSO_SCK_ATMEGA32K
                     Me.Label2.Text = "Delay:" & Str(Comunicacion.delay)
                     Me.Label6.Text = "Clocks/Sck:" & Str(Comunicacion.clocks_pulso_sck)
                     Archivo = New Memoria.ClasseMemoriaAtmel8(2048, 8, 16, 128, 8, 8)
@@ -603,15 +603,15 @@ Public Class Form1
             Case "AT-Mega 64k"
                 Ok = MsgBox("Se va a reinicializar el contenido de las memorias.", MsgBoxStyle.OkCancel)
                 If Ok = MsgBoxResult.Ok Then
-                    BajoNivel.Twd_Flash = 1
-                    BajoNivel.Twd_Eprom = 2
-                    BajoNivel.Trd_Eprom = 1
-                    BajoNivel.Twd_Erase = 4
-                    BajoNivel.Tw_Init = 8
-                    Me.TrackBar1.Value = 1
-                    Comunicacion.delay = 1
-                    Me.TrackBar2.Value = 8
-                    Comunicacion.clocks_pulso_sck = 8
+                    BajoNivel.Twd_Flash = TWD_FLASH_ATMEGA64K
+                    BajoNivel.Twd_Eprom = TWD_EPROM_ATMEGA64K
+                    BajoNivel.Trd_Eprom = TRD_EPROM_ATMEGA64K
+                    BajoNivel.Twd_Erase = TWD_ERASE_ATMEGA64K
+                    BajoNivel.Tw_Init = TW_INIT_ATMEGA64K
+                    Me.TrackBar1.Value = DELAY_ATMEGA64K
+                    Comunicacion.delay = DELAY_ATMEGA64K
+                    Me.TrackBar2.Value = CLOCKS_PULSO_SCK_ATMEGA64K
+                    Comunicacion.clocks_pulso_sck = CLOCKS_PULSO_SCK_ATMEGA64K
                     Me.Label2.Text = "Delay:" & Str(Comunicacion.delay)
                     Me.Label6.Text = "Clocks/Sck:" & Str(Comunicacion.clocks_pulso_sck)
                     Archivo = New Memoria.ClasseMemoriaAtmel8(4096, 8, 16, 256, 8, 8)
