@@ -59,7 +59,7 @@ Module Memoria
             ' A destination at or beyond Filas * Columnas writes nothing at all, neither the fill
             ' nor the value, so data past the end of the image is silently dropped.
             If direccion_destino < (Filas * Columnas) Then
-                PosicionFila = CInt(Fix(direccion_origen / Columnas))
+                PosicionFila = Fix(direccion_origen / Columnas)
                 PosicionColumna = direccion_origen Mod Columnas
                 ' When direccion_origen is not below direccion_destino, for example for a record
                 ' placed lower than an earlier one, no cells are filled and only the value is
@@ -84,7 +84,7 @@ Module Memoria
                     End Select
                     PosicionColumna = PosicionColumna + 1
                 Next
-                PosicionFila = CInt(Fix(direccion_destino / Columnas))
+                PosicionFila = Fix(direccion_destino / Columnas)
 
                 PosicionColumna = direccion_destino Mod Columnas
                 Contenido(PosicionFila, PosicionColumna) = dato
@@ -155,7 +155,7 @@ Module Memoria
                             ' HEX addresses count bytes, but a 16-bit image counts words, so the
                             ' address is halved. For example, byte address 0100 hex becomes word
                             ' 80 hex.
-                            DireccionLinea = CInt(Int(DireccionLinea / 2))
+                            DireccionLinea = Int(DireccionLinea / 2)
                         Case Else
                     End Select
                     ' ByteLeido still holds the four address characters read from the file, so the
@@ -356,15 +356,15 @@ InterrupcionError:
                             ' Cells hold high byte then low byte, so characters 3–4 go to the
                             ' low-byte command and characters 1–2 to the high-byte command, at the
                             ' same word address.
-                            ComandoWriteProgramMemoryBajoAVR(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), OrdenError)
-                            ComandoWriteProgramMemoryAltoAVR(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                            ComandoWriteProgramMemoryBajoAVR(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), OrdenError)
+                            ComandoWriteProgramMemoryAltoAVR(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                             Pausa(Twd_Flash)
                             ProgresoAux = ContadorPosicionLibre
                         End If
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         ' ProgresoAux holds the last programmed address. For example, with
                         ' PrimeraPosicionLibre 200, word 99 gives 49.
-                        Progreso = CInt(Int(ProgresoAux / (FilaFinalLibre + 0.1) * 100))
+                        Progreso = Int(ProgresoAux / (FilaFinalLibre + 0.1) * 100)
                         ' UI events run here during the pass, so the caller must keep controls
                         ' from starting another operation.
                         Application.DoEvents()
@@ -407,7 +407,7 @@ InterrupcionError:
                         If Flash.Contenido(i, j) <> "FFFF" Then
                             ' The load address is the word offset inside the page buffer, not the
                             ' absolute address.
-                            ComandoLoadProgramMemoryPage(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                            ComandoLoadProgramMemoryPage(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                             ' This rebuilds the absolute word address from the page count and the
                             ' offset. For example, page size 32, page 3, offset 5 gives 101.
                             ProgresoActual = (ContadorPaginas * Flash.TamanioPagina) + ContadorPosicionLibre
@@ -417,12 +417,12 @@ InterrupcionError:
                         ' every word in it was skipped as blank. The pause follows each commit,
                         ' not each loaded word.
                         If ContadorPosicionLibre = Flash.TamanioPagina Then
-                            ComandoWriteProgramMemoryPageATMega8K(NatAByteBin(CStr(ContadorPaginas)), OrdenError)
+                            ComandoWriteProgramMemoryPageATMega8K(NatAByteBin(ContadorPaginas), OrdenError)
                             ContadorPaginas = ContadorPaginas + 1
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
-                        Progreso = CInt(Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100))
+                        Progreso = Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100)
                         Application.DoEvents()
                     Next
                 Next
@@ -458,17 +458,17 @@ InterrupcionError:
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
                         If Flash.Contenido(i, j) <> "FFFF" Then
-                            ComandoLoadProgramMemoryPage(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                            ComandoLoadProgramMemoryPage(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                             ProgresoActual = (ContadorPaginas * Flash.TamanioPagina) + ContadorPosicionLibre
                         End If
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         If ContadorPosicionLibre = Flash.TamanioPagina Then
-                            ComandoWriteProgramMemoryPageATMega16K(NatAByteBin(CStr(ContadorPaginas)), OrdenError)
+                            ComandoWriteProgramMemoryPageATMega16K(NatAByteBin(ContadorPaginas), OrdenError)
                             ContadorPaginas = ContadorPaginas + 1
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
-                        Progreso = CInt(Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100))
+                        Progreso = Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100)
                         Application.DoEvents()
                     Next
                 Next
@@ -504,17 +504,17 @@ InterrupcionError:
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
                         If Flash.Contenido(i, j) <> "FFFF" Then
-                            ComandoLoadProgramMemoryPage(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                            ComandoLoadProgramMemoryPage(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                             ProgresoActual = (ContadorPaginas * Flash.TamanioPagina) + ContadorPosicionLibre
                         End If
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         If ContadorPosicionLibre = Flash.TamanioPagina Then
-                            ComandoWriteProgramMemoryPageATMega32K(NatAByteBin(CStr(ContadorPaginas)), OrdenError)
+                            ComandoWriteProgramMemoryPageATMega32K(NatAByteBin(ContadorPaginas), OrdenError)
                             ContadorPaginas = ContadorPaginas + 1
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
-                        Progreso = CInt(Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100))
+                        Progreso = Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100)
                         Application.DoEvents()
                     Next
                 Next
@@ -550,17 +550,17 @@ InterrupcionError:
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
                         If Flash.Contenido(i, j) <> "FFFF" Then
-                            ComandoLoadProgramMemoryPage(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                            ComandoLoadProgramMemoryPage(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                             ProgresoActual = (ContadorPaginas * Flash.TamanioPagina) + ContadorPosicionLibre
                         End If
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         If ContadorPosicionLibre = Flash.TamanioPagina Then
-                            ComandoWriteProgramMemoryPageATMega64K(NatAByteBin(CStr(ContadorPaginas)), OrdenError)
+                            ComandoWriteProgramMemoryPageATMega64K(NatAByteBin(ContadorPaginas), OrdenError)
                             ContadorPaginas = ContadorPaginas + 1
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
-                        Progreso = CInt(Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100))
+                        Progreso = Int((ProgresoActual / (FilaFinalLibre + 0.1)) * 100)
                         Application.DoEvents()
                     Next
                 Next
@@ -592,14 +592,14 @@ InterrupcionError:
                 FilaFinalLibre = 0
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
-                        ComandoWriteProgramMemoryBajoAVR(NatAWordBin(CStr(FilaFinalLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), OrdenError)
-                        ComandoWriteProgramMemoryAltoAVR(NatAWordBin(CStr(FilaFinalLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                        ComandoWriteProgramMemoryBajoAVR(NatAWordBin(FilaFinalLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), OrdenError)
+                        ComandoWriteProgramMemoryAltoAVR(NatAWordBin(FilaFinalLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                         Pausa(Twd_Flash)
                         FilaFinalLibre = FilaFinalLibre + 1
                     Next
                     ' Adding 0.1 keeps the divisor non-zero for a one-cell image. For example,
                     ' 4096 words gives 4096/4095.1*100, which truncates to 100 at the end.
-                    Progreso = CInt(Int(FilaFinalLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(FilaFinalLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                 Next
                 Progreso = 0
@@ -631,10 +631,10 @@ InterrupcionError:
                 ContadorPaginas = 0
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
-                        ComandoLoadProgramMemoryPage(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                        ComandoLoadProgramMemoryPage(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         If ContadorPosicionLibre = Flash.TamanioPagina Then
-                            ComandoWriteProgramMemoryPageATMega8K(NatAByteBin(CStr(ContadorPaginas)), OrdenError)
+                            ComandoWriteProgramMemoryPageATMega8K(NatAByteBin(ContadorPaginas), OrdenError)
                             ContadorPaginas = ContadorPaginas + 1
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
@@ -643,7 +643,7 @@ InterrupcionError:
                     ' Counts the words sent so far: committed pages times the page size, plus the
                     ' words loaded into the current page.
                     FilaFinalLibre = ContadorPaginas * Flash.TamanioPagina + ContadorPosicionLibre
-                    Progreso = CInt(Int(FilaFinalLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(FilaFinalLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                 Next
                 Progreso = 0
@@ -676,17 +676,17 @@ InterrupcionError:
                 ContadorPaginas = 0
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
-                        ComandoLoadProgramMemoryPage(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                        ComandoLoadProgramMemoryPage(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         If ContadorPosicionLibre = Flash.TamanioPagina Then
-                            ComandoWriteProgramMemoryPageATMega16K(NatAByteBin(CStr(ContadorPaginas)), OrdenError)
+                            ComandoWriteProgramMemoryPageATMega16K(NatAByteBin(ContadorPaginas), OrdenError)
                             ContadorPaginas = ContadorPaginas + 1
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
                     Next
                     FilaFinalLibre = ContadorPaginas * Flash.TamanioPagina + ContadorPosicionLibre
-                    Progreso = CInt(Int(FilaFinalLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(FilaFinalLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                 Next
                 Progreso = 0
@@ -718,17 +718,17 @@ InterrupcionError:
                 ContadorPaginas = 0
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
-                        ComandoLoadProgramMemoryPage(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                        ComandoLoadProgramMemoryPage(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         If ContadorPosicionLibre = Flash.TamanioPagina Then
-                            ComandoWriteProgramMemoryPageATMega32K(NatAByteBin(CStr(ContadorPaginas)), OrdenError)
+                            ComandoWriteProgramMemoryPageATMega32K(NatAByteBin(ContadorPaginas), OrdenError)
                             ContadorPaginas = ContadorPaginas + 1
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
                     Next
                     FilaFinalLibre = ContadorPaginas * Flash.TamanioPagina + ContadorPosicionLibre
-                    Progreso = CInt(Int(FilaFinalLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(FilaFinalLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                 Next
                 Progreso = 0
@@ -760,17 +760,17 @@ InterrupcionError:
                 ContadorPaginas = 0
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
-                        ComandoLoadProgramMemoryPage(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
+                        ComandoLoadProgramMemoryPage(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Mid(Flash.Contenido(i, j), 3, 2)), ByteHexABin(Mid(Flash.Contenido(i, j), 1, 2)), OrdenError)
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         If ContadorPosicionLibre = Flash.TamanioPagina Then
-                            ComandoWriteProgramMemoryPageATMega64K(NatAByteBin(CStr(ContadorPaginas)), OrdenError)
+                            ComandoWriteProgramMemoryPageATMega64K(NatAByteBin(ContadorPaginas), OrdenError)
                             ContadorPaginas = ContadorPaginas + 1
                             ContadorPosicionLibre = 0
                             Pausa(Twd_Flash)
                         End If
                     Next
                     FilaFinalLibre = ContadorPaginas * Flash.TamanioPagina + ContadorPosicionLibre
-                    Progreso = CInt(Int(FilaFinalLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(FilaFinalLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                 Next
                 Progreso = 0
@@ -797,14 +797,14 @@ InterrupcionError:
                 ContadorPosicionLibre = 0
                 For i = 0 To Flash.Filas - 1
                     For j = 0 To Flash.Columnas - 1
-                        CadenaByte = ComandoReadProgramMemoryBajo(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError)
+                        CadenaByte = ComandoReadProgramMemoryBajo(NatAWordBin(ContadorPosicionLibre), OrdenError)
                         ' The high byte is read second but placed first, so the result has the
                         ' same high-low order as the stored cells.
-                        CadenaByte = ComandoReadProgramMemoryAlto(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError) & CadenaByte
+                        CadenaByte = ComandoReadProgramMemoryAlto(NatAWordBin(ContadorPosicionLibre), OrdenError) & CadenaByte
                         Flash.Contenido(i, j) = WordBinAHex(CadenaByte)
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                     Next
-                    Progreso = CInt(Int(ContadorPosicionLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(ContadorPosicionLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                 Next
                 Progreso = 0
@@ -843,8 +843,8 @@ InterrupcionError:
                 Do While i <= Flash.Filas - 1 And VerificacionCompletaFlash
                     j = 0
                     Do While j <= Flash.Columnas - 1 And VerificacionCompletaFlash
-                        CadenaByte = ComandoReadProgramMemoryBajo(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError)
-                        CadenaByte = ComandoReadProgramMemoryAlto(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError) & CadenaByte
+                        CadenaByte = ComandoReadProgramMemoryBajo(NatAWordBin(ContadorPosicionLibre), OrdenError)
+                        CadenaByte = ComandoReadProgramMemoryAlto(NatAWordBin(ContadorPosicionLibre), OrdenError) & CadenaByte
                         If Flash.Contenido(i, j) <> WordBinAHex(CadenaByte) Then
                             VerificacionCompletaFlash = False
                             direccion_error = ContadorPosicionLibre
@@ -852,7 +852,7 @@ InterrupcionError:
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         j = j + 1
                     Loop
-                    Progreso = CInt(Int(ContadorPosicionLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(ContadorPosicionLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                     i = i + 1
                 Loop
@@ -890,8 +890,8 @@ InterrupcionError:
                     j = 0
                     Do While j <= Flash.Columnas - 1 And VerificacionRapidaFlash
                         If Flash.Contenido(i, j) <> "FFFF" Then
-                            CadenaByte = ComandoReadProgramMemoryBajo(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError)
-                            CadenaByte = ComandoReadProgramMemoryAlto(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError) & CadenaByte
+                            CadenaByte = ComandoReadProgramMemoryBajo(NatAWordBin(ContadorPosicionLibre), OrdenError)
+                            CadenaByte = ComandoReadProgramMemoryAlto(NatAWordBin(ContadorPosicionLibre), OrdenError) & CadenaByte
                             If Flash.Contenido(i, j) <> WordBinAHex(CadenaByte) Then
                                 VerificacionRapidaFlash = False
                                 direccion_error = ContadorPosicionLibre
@@ -901,7 +901,7 @@ InterrupcionError:
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         ' The 0.1 in the divisor keeps it non-zero when the image is blank and
                         ' PrimeraPosicionLibre returns 0.
-                        Progreso = CInt(Int(ProgresoAux / (FilaFinal + 0.1) * 100))
+                        Progreso = Int(ProgresoAux / (FilaFinal + 0.1) * 100)
                         Application.DoEvents()
                         j = j + 1
                     Loop
@@ -931,11 +931,11 @@ InterrupcionError:
                     For j = 0 To Eprom.Columnas - 1
                         ' EEPROM cells are 8-bit, two hex characters each, and are written one
                         ' byte at a time with a pause after each.
-                        ComandoWriteEpromMemory(NatAWordBin(CStr(FilaFinalLibre)), ByteHexABin(CStr(Eprom.Contenido(i, j))), OrdenError)
+                        ComandoWriteEpromMemory(NatAWordBin(FilaFinalLibre), ByteHexABin(Eprom.Contenido(i, j)), OrdenError)
                         Pausa(Twd_Eprom)
                         FilaFinalLibre = FilaFinalLibre + 1
                     Next
-                    Progreso = CInt(Int(FilaFinalLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(FilaFinalLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                 Next
                 Progreso = 0
@@ -961,11 +961,11 @@ InterrupcionError:
                 ContadorPosicionLibre = 0
                 For i = 0 To Eprom.Filas - 1
                     For j = 0 To Eprom.Columnas - 1
-                        CadenaByte = ComandoReadEpromMemory(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError)
+                        CadenaByte = ComandoReadEpromMemory(NatAWordBin(ContadorPosicionLibre), OrdenError)
                         Eprom.Contenido(i, j) = ByteBinAHex(CadenaByte)
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                     Next
-                    Progreso = CInt(Int(ContadorPosicionLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(ContadorPosicionLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                 Next
                 Progreso = 0
@@ -997,12 +997,12 @@ InterrupcionError:
                 For i = 0 To Eprom.Filas - 1
                     For j = 0 To Eprom.Columnas - 1
                         If Eprom.Contenido(i, j) <> "FF" Then
-                            ComandoWriteEpromMemory(NatAWordBin(CStr(ContadorPosicionLibre)), ByteHexABin(Eprom.Contenido(i, j)), OrdenError)
+                            ComandoWriteEpromMemory(NatAWordBin(ContadorPosicionLibre), ByteHexABin(Eprom.Contenido(i, j)), OrdenError)
                             Pausa(Twd_Eprom)
                             ProgresoAux = ContadorPosicionLibre
                         End If
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
-                        Progreso = CInt(Int(ProgresoAux / (FilaFinalLibre + 0.1) * 100))
+                        Progreso = Int(ProgresoAux / (FilaFinalLibre + 0.1) * 100)
                         Application.DoEvents()
                     Next
                 Next
@@ -1038,7 +1038,7 @@ InterrupcionError:
                 Do While i <= Eprom.Filas - 1 And VerificacionCompletaEprom
                     j = 0
                     Do While j <= Eprom.Columnas - 1 And VerificacionCompletaEprom
-                        CadenaByte = ComandoReadEpromMemory(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError)
+                        CadenaByte = ComandoReadEpromMemory(NatAWordBin(ContadorPosicionLibre), OrdenError)
                         If Eprom.Contenido(i, j) <> ByteBinAHex(CadenaByte) Then
                             VerificacionCompletaEprom = False
                             direccion_error = ContadorPosicionLibre
@@ -1046,7 +1046,7 @@ InterrupcionError:
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
                         j = j + 1
                     Loop
-                    Progreso = CInt(Int(ContadorPosicionLibre / (FilaFinal + 0.1) * 100))
+                    Progreso = Int(ContadorPosicionLibre / (FilaFinal + 0.1) * 100)
                     Application.DoEvents()
                     i = i + 1
                 Loop
@@ -1084,7 +1084,7 @@ InterrupcionError:
                     j = 0
                     Do While j <= Eprom.Columnas - 1 And VerificacionRapidaEprom
                         If Eprom.Contenido(i, j) <> "FF" Then
-                            CadenaByte = ComandoReadEpromMemory(NatAWordBin(CStr(ContadorPosicionLibre)), OrdenError)
+                            CadenaByte = ComandoReadEpromMemory(NatAWordBin(ContadorPosicionLibre), OrdenError)
                             If Eprom.Contenido(i, j) <> ByteBinAHex(CadenaByte) Then
                                 VerificacionRapidaEprom = False
                                 direccion_error = ContadorPosicionLibre
@@ -1093,7 +1093,7 @@ InterrupcionError:
                             Pausa(Trd_Eprom)
                         End If
                         ContadorPosicionLibre = ContadorPosicionLibre + 1
-                        Progreso = CInt(Int(ProgresoAux / (FilaFinal + 0.1) * 100))
+                        Progreso = Int(ProgresoAux / (FilaFinal + 0.1) * 100)
                         Application.DoEvents()
                         j = j + 1
                     Loop
