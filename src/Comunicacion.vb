@@ -643,7 +643,6 @@ Module Comunicacion
 
         valor_recibido = "00000000"
         echo = ""
-        echo = ""
 
         comando_a_enviar = "101011001110000000000000" & lockbits
 

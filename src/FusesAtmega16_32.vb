@@ -3,7 +3,6 @@ Public Class FusesAtmega16_32
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim Comando As String
         Dim Fuses As String
-        Dim QueFuse As Byte
 
         ' Start with all eight positions at "0"; each one is then set from its box.
         Fuses = "00000000"
@@ -40,8 +39,6 @@ Public Class FusesAtmega16_32
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim Comando As String
-        Dim Respuesta As String
-        Dim QueFuse As Byte
         Dim Fuses As String
 
         ActivaProgramacionAVR()
@@ -69,7 +66,6 @@ Public Class FusesAtmega16_32
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim Comando As String
         Dim Fuses As String
-        Dim QueFuse As Byte
 
         Fuses = "00000000"
         ActivaProgramacionAVR()
@@ -102,8 +98,6 @@ Public Class FusesAtmega16_32
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Dim Comando As String
-        Dim Respuesta As String
-        Dim QueFuse As Byte
         Dim Fuses As String
 
         ActivaProgramacionAVR()
