@@ -313,7 +313,7 @@ Module Comunicacion
         Comunica(Mid(comando_a_enviar, 25, 8), valor_recibido)
         echo = echo & valor_recibido
 
-        Pausa(Twd_flash)
+        Pausa(Twd_Flash)
 
     End Sub
     Sub ComandoWriteProgramMemoryPageATMega16K(ByVal direccion As String, ByRef echo As String)
@@ -336,7 +336,7 @@ Module Comunicacion
         Comunica(Mid(comando_a_enviar, 25, 8), valor_recibido)
         echo = echo & valor_recibido
 
-        Pausa(Twd_flash)
+        Pausa(Twd_Flash)
 
     End Sub
     Sub ComandoWriteProgramMemoryPageATMega32K(ByVal direccion As String, ByRef echo As String)
@@ -381,7 +381,7 @@ Module Comunicacion
         Comunica(Mid(comando_a_enviar, 25, 8), valor_recibido)
         echo = echo & valor_recibido
 
-        Pausa(Twd_flash)
+        Pausa(Twd_Flash)
 
     End Sub
     Function ComandoReadProgramMemoryAlto(ByVal direccion As String, ByRef echo As String) As String

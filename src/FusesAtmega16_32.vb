@@ -134,6 +134,6 @@ Public Class FusesAtmega16_32
         Me.Dispose()
     End Sub
 
-    Private Sub FusesAtmega32_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FusesAtmega16_32_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     End Sub
 End Class
