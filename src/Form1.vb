@@ -29,8 +29,8 @@ Public Class Form1
         Else
             Archivo.Flash.Inicializa()
             resultado = Archivo.Flash.AbreHex(OpenFileDialog1.FileName)
-            ' 16 * 2 + 1 evaluates to 33. The third argument is 12, as in Form1_Load and the chip
-            ' change, so the view keeps the rows that the scroll range is sized for.
+            ' 12 rows, as in Form1_Load and the chip change, so the view keeps the rows that the
+            ' scroll range is sized for.
             Archivo.Flash.ConfiguraCadenaTextoHEX(16 * 2 + 1, 8, 12)
             Archivo.Flash.RellenaCadenaTextoHEX(0)
             Me.TextBox1.Text = Archivo.Flash.CadenaTextoHEX
